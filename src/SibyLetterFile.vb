@@ -11,25 +11,28 @@ Public Class SibyLetterFile
     Dim line As String
     Dim order As Integer = 1
 
-    ' The first line of each block is a header and is skipped. The lines that follow, up to a
-    ' blank line or the end of the file, fill the table for the next order.
-    Do
-      line = sr.ReadLine()
-      If (line Is Nothing) Then Exit Do
-      ReDim Preserve result(order - 1)
-      Dim dic As Dictionary(Of String, String) = New Dictionary(Of String, String)()
-      result(order - 1) = dic
+    Try
+      ' The first line of each block is a header and is skipped. The lines that follow, up to a
+      ' blank line or the end of the file, fill the table for the next order.
       Do
         line = sr.ReadLine()
         If (line Is Nothing) Then Exit Do
-        If (line.Length = 0) Then Exit Do
-        ' The key is the first order - 1 characters, one separator is skipped, and the rest is the
-        ' value. A duplicate key or a line shorter than order throws.
-        dic.Add(line.Substring(0, order - 1), line.Substring(order))
+        ReDim Preserve result(order - 1)
+        Dim dic As Dictionary(Of String, String) = New Dictionary(Of String, String)()
+        result(order - 1) = dic
+        Do
+          line = sr.ReadLine()
+          If (line Is Nothing) Then Exit Do
+          If (line.Length = 0) Then Exit Do
+          ' The key is the first order - 1 characters, one separator is skipped, and the rest is the
+          ' value. A duplicate key or a line shorter than order throws.
+          dic.Add(line.Substring(0, order - 1), line.Substring(order))
+        Loop
+        order += 1
       Loop
-      order += 1
-    Loop
-    sr.Close()
+    Finally
+      sr.Close()
+    End Try
     Return result
   End Function
 
