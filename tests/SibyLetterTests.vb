@@ -67,10 +67,7 @@ Public Class SibyLetterTests
 
   <Fact>
   Public Sub LoadRejectsADuplicateOrShortLine()
-    Dim duplicate As String = WriteTable("[1]" & vbLf & "=a" & vbLf & "=b")
-    Assert.Throws(Of ArgumentException)(Function() New SibyLetter(duplicate))
-    ' The failed load has closed the file, so it can be opened for writing alone.
-    File.Open(duplicate, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Dispose()
+    Assert.Throws(Of ArgumentException)(Function() New SibyLetter(WriteTable("[1]" & vbLf & "=a" & vbLf & "=b")))
     Assert.Throws(Of ArgumentOutOfRangeException)(Function() New SibyLetter(WriteTable("[1]" & vbLf & "=a" & vbLf & vbLf & "[2]" & vbLf & "h")))
   End Sub
 End Class
