@@ -42,8 +42,8 @@ Public Class SibyLetter
     If (context Is Nothing) Then
       Throw New ArgumentNullException("contextChars")
     End If
-    Const VALID_LETTERS As String = "abcdefghijklmnopqrstuvwxyzABCDEFGHIJKLMNOPQRSTUVWXYZƒŠŒ™šœŸªºàáâãäåæçèéêëìíîïðñòóôõöøùúûüýþÿÀÁÂÃÄÅÆÇÈÉÊËÌÍÎÏÐÑÒÓÔÕÖØÙÚÛÜÝÞß"
-    Const BOUND_CHAR As Char = "_"c
+    Const VALID_LETTERS As String = Alphabet
+    Const BOUND_CHAR As Char = BoundChar
     Dim topOrder As Integer = m_maxOrder
     context = context.ToLower()
     ' The context is brought to exactly MaxOrder - 1 characters, padded on the left or cut to its
